@@ -75,7 +75,9 @@ Public Class frmQRBarcode
 
         ' Every panel and label gets a MouseDragEvent_Form bound to this form, so the borderless
         ' form can be dragged from them; editors and buttons are left out of the list.
-        GetDraggableControls(Me).ForEach(Sub(x) Dim be As MouseDragEvent_Form = New MouseDragEvent_Form(Me, x))
+        GetDraggableControls(Me).ForEach(Sub(x)
+                                             Dim be As MouseDragEvent_Form = New MouseDragEvent_Form(Me, x)
+                                         End Sub)
 
     End Sub
 

@@ -177,7 +177,7 @@ Public Module modComSpread
 
                     End With
                 End If
-                If ctrl.HasChildren Then SpreadSetCursor(ctrl)
+                If ctrl.HasChildren Then SpreadSetCursor(ctrl, NotCopyString)
             Next
         Catch ex As Exception
             SpreadSetCursor = ex.Message
