@@ -247,7 +247,8 @@ Namespace FarPoint.Win.Spread
         Public ReadOnly Property PreviewControl As PrintPreviewControl
     End Class
 
-    ''' <summary>The size of a block of copied cells, as put on the clipboard.</summary>
+    ''' <summary>The size of a block of copied cells, as put on the clipboard (serializable, as the clipboard needs).</summary>
+    <Serializable>
     Public Class CellInfoRange
         Public Sub New(rowCount As Integer, columnCount As Integer)
             Me.RowCount = rowCount
