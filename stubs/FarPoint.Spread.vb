@@ -203,15 +203,15 @@ Namespace FarPoint.Win.Spread
             End Get
         End Property
 
-        Public ReadOnly Property Rows As RowCollection
+        Public ReadOnly Property Rows As TaggedCollection(Of Row)
             Get
-                Return New RowCollection(_rows)
+                Return New TaggedCollection(Of Row)(_rows, Function(r) r.Tag)
             End Get
         End Property
 
-        Public ReadOnly Property Columns As ColumnCollection
+        Public ReadOnly Property Columns As TaggedCollection(Of Column)
             Get
-                Return New ColumnCollection(_columns)
+                Return New TaggedCollection(Of Column)(_columns, Function(c) c.Tag)
             End Get
         End Property
 
@@ -394,15 +394,15 @@ Namespace FarPoint.Win.Spread
         Public Property Visible As Boolean = True
 
         ''' <summary>The sheet's own columns, which carry the header labels.</summary>
-        Public ReadOnly Property Columns As ColumnCollection
+        Public ReadOnly Property Columns As TaggedCollection(Of Column)
             Get
                 Return _sheet.Columns
             End Get
         End Property
 
-        Public ReadOnly Property Rows As RowCollection
+        Public ReadOnly Property Rows As TaggedCollection(Of Row)
             Get
-                Return New RowCollection(_rows)
+                Return New TaggedCollection(Of Row)(_rows, Function(r) r.Tag)
             End Get
         End Property
 
@@ -483,59 +483,32 @@ Namespace FarPoint.Win.Spread
         End Function
     End Class
 
-    Public Class RowCollection
-        Implements IEnumerable(Of Row)
+    ''' <summary>Rows or columns in index order, found by index or by tag.</summary>
+    Public Class TaggedCollection(Of T)
+        Implements IEnumerable(Of T)
 
-        Private ReadOnly _rows As List(Of Row)
+        Private ReadOnly _items As List(Of T)
+        Private ReadOnly _tag As Func(Of T, Object)
 
-        Friend Sub New(rows As List(Of Row))
-            _rows = rows
+        Friend Sub New(items As List(Of T), tag As Func(Of T, Object))
+            _items = items
+            _tag = tag
         End Sub
 
-        Default Public ReadOnly Property Item(index As Integer) As Row
+        Default Public ReadOnly Property Item(index As Integer) As T
             Get
-                Return _rows(index)
+                Return _items(index)
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(tag As String) As Row
+        Default Public ReadOnly Property Item(tag As String) As T
             Get
-                Return _rows.FirstOrDefault(Function(r) Equals(r.Tag, tag))
+                Return _items.FirstOrDefault(Function(x) Equals(_tag(x), tag))
             End Get
         End Property
 
-        Public Function GetEnumerator() As IEnumerator(Of Row) Implements IEnumerable(Of Row).GetEnumerator
-            Return _rows.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
-    End Class
-
-    Public Class ColumnCollection
-        Implements IEnumerable(Of Column)
-
-        Private ReadOnly _columns As List(Of Column)
-
-        Friend Sub New(columns As List(Of Column))
-            _columns = columns
-        End Sub
-
-        Default Public ReadOnly Property Item(index As Integer) As Column
-            Get
-                Return _columns(index)
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(tag As String) As Column
-            Get
-                Return _columns.FirstOrDefault(Function(c) Equals(c.Tag, tag))
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of Column) Implements IEnumerable(Of Column).GetEnumerator
-            Return _columns.GetEnumerator()
+        Public Function GetEnumerator() As IEnumerator(Of T) Implements IEnumerable(Of T).GetEnumerator
+            Return _items.GetEnumerator()
         End Function
 
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
