@@ -1,6 +1,8 @@
 ' Stand-in for FarPoint Spread (no registry serves it): the grid control and its sheet model.
 ' The model is real (cells, rows, columns, spans, selections, sorting, row moves, Excel files
-' through NPOI); painting and printing are left out.
+' through NPOI); Ctrl+C on the focused grid copies the selection to the clipboard as tab/CRLF text,
+' with the grid's own cell block unless the input map binds the key to copy-as-text; painting
+' and printing are left out.
 Imports System.Collections.ObjectModel
 Imports System.Drawing.Printing
 Imports System.IO
@@ -71,6 +73,25 @@ Namespace FarPoint.Win.Spread
             If Not _inputMaps.ContainsKey(mode) Then _inputMaps(mode) = New InputMap()
             Return _inputMaps(mode)
         End Function
+
+        ''' <summary>
+        ''' After the caller's KeyDown handlers, Ctrl+C copies the first selection (else the active
+        ''' cell) as tab/CRLF text: text only where the focused input map binds the key to
+        ''' ClipboardCopyAsString, else with the grid's own CellInfoRange block too.
+        ''' </summary>
+        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+            MyBase.OnKeyDown(e)
+            If e.KeyData <> (Keys.Control Or Keys.C) Then Return
+            Dim sv = ActiveSheet
+            Dim range = If(sv.SelectionCount > 0, sv.GetSelection(0), New CellRange(sv.ActiveRowIndex, sv.ActiveColumnIndex, 1, 1))
+            Dim data As New DataObject(DataFormats.UnicodeText, String.Join(vbCrLf,
+                Enumerable.Range(range.Row, range.RowCount).Select(Function(r) String.Join(vbTab,
+                    Enumerable.Range(range.Column, range.ColumnCount).Select(Function(c) sv.Cells(r, c).Text)))))
+            If GetInputMap(InputMapMode.WhenFocused).Get(New Keystroke(Keys.C, Keys.Control)) IsNot SpreadActions.ClipboardCopyAsString Then
+                data.SetData("FarPoint.Win.Spread.CellInfoRange", New CellInfoRange(range.RowCount, range.ColumnCount))
+            End If
+            Clipboard.SetDataObject(data)
+        End Sub
 
         Protected Overridable Sub OnComboDropDown(e As EditorNotifyEventArgs)
             RaiseEvent ComboDropDown(Me, e)

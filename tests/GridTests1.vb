@@ -89,21 +89,29 @@ Public Class GridTests1
         Assert.Equal({1, 1}, At(s))
     End Sub
 
-    ' Whether each spread (on the form, in a panel) maps Ctrl+C to copy-as-text
+    ' Whether each spread (on the form, in a panel) maps Ctrl+C to copy-as-text, then whether a
+    ' Ctrl+C key on the nested one with a 2x2 selection copies its text, and the grid's own block
     Private Shared Function CopyMapped(notCopy As Boolean?) As IEnumerable(Of Boolean)
-        Dim f As New Form, p As New Panel
-        p.Controls.Add(New FpSpread) : f.Controls.Add(New FpSpread) : f.Controls.Add(p)
+        Dim f As New Form, p As New Panel, nested As New KeySpread
+        nested.Sheets.Add(New SheetView With {.RowCount = 3, .ColumnCount = 3})
+        p.Controls.Add(nested) : f.Controls.Add(New FpSpread) : f.Controls.Add(p)
         Assert.Equal(" ", If(notCopy.HasValue, SpreadSetCursor(f, notCopy.Value), SpreadSetCursor(f)))
         Dim list = Controls(f).OfType(Of FpSpread)
         Assert.All(list, Sub(s) Assert.Equal({Cursors.Arrow, Cursors.Arrow}, {s.GetCursor(CursorType.Normal), s.GetCursor(CursorType.LockedCell)}))
-        Return list.Select(Function(s) s.GetInputMap(InputMapMode.WhenFocused).Get(New Keystroke(Keys.C, Keys.Control)) Is SpreadActions.ClipboardCopyAsString)
+        Dim cells = nested.ActiveSheet.Cells
+        cells(1, 1).Value = "A01" : cells(1, 2).Value = "Apple" : cells(2, 1).Value = "B02" : cells(2, 2).Value = "Pear"
+        nested.ActiveSheet.AddSelection(1, 1, 2, 2)
+        nested.Press(Keys.Control Or Keys.C)
+        Return list.Select(Function(s) s.GetInputMap(InputMapMode.WhenFocused).Get(New Keystroke(Keys.C, Keys.Control)) Is SpreadActions.ClipboardCopyAsString).
+            Concat({Clipboard.GetText() = "A01" & vbTab & "Apple" & vbCrLf & "B02" & vbTab & "Pear",
+                    Clipboard.GetDataObject().GetDataPresent("FarPoint.Win.Spread.CellInfoRange")})
     End Function
 
     <Fact>
     Sub SetCursor_NestedSpreadsToo_NotCopyStringPassedDown()
-        Assert.Equal({True, True}, CopyMapped(Nothing))
-        Assert.Equal({False, False}, CopyMapped(True))
-        Assert.Equal({True, True}, CopyMapped(False))
+        Assert.Equal({True, True, True, False}, CopyMapped(Nothing))
+        Assert.Equal({False, False, True, True}, CopyMapped(True))
+        Assert.Equal({True, True, True, False}, CopyMapped(False))
     End Sub
 
     <Fact>

@@ -265,16 +265,20 @@ Public Class GridTests2
         Dim s = NewSpread(5, 5), sv = s.ActiveSheet
         sv.AddSpanCell(2, 2, 2, 2)
         sv.AddSpanCell(0, 3, 1, 2)
-        Clipboard.SetDataObject(New DataObject("FarPoint.Win.Spread.CellInfoRange", New CellInfoRange(2, 2)))
+        AddHandler s.KeyDown, AddressOf SpanController.PasteSpanClear
+        sv.AddSelection(0, 0, 2, 2)
         sv.SetActiveCell(1, 1)
-        SpanController.PasteSpanClear(s, New KeyEventArgs(Keys.Control Or Keys.V))
+        s.Press(Keys.Control Or Keys.C)
         Assert.NotNull(sv.GetSpanCell(2, 2))
-        sv.AddSelection(1, 1, 1, 1)
-        SpanController.PasteSpanClear(s, New KeyEventArgs(Keys.Control Or Keys.C))
-        Assert.NotNull(sv.GetSpanCell(2, 2))
-        SpanController.PasteSpanClear(s, New KeyEventArgs(Keys.Control Or Keys.V))
+        s.Press(Keys.Control Or Keys.V)
         Assert.Null(sv.GetSpanCell(2, 2))
         Assert.NotNull(sv.GetSpanCell(0, 3))
+        Dim other = NewSpread(5, 5)
+        other.ActiveSheet.AddSpanCell(2, 2, 2, 2)
+        other.ActiveSheet.SetActiveCell(1, 1)
+        AddHandler other.KeyDown, AddressOf SpanController.PasteSpanClear
+        other.Press(Keys.Control Or Keys.V)
+        Assert.NotNull(other.ActiveSheet.GetSpanCell(2, 2))
     End Sub
 
     <Fact>

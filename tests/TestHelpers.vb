@@ -5,14 +5,23 @@ Imports FarPoint.Win.Spread
 
 Friend Module TestHelpers
     ''' <summary>A spread with one sheet of the given size, on a shown form.</summary>
-    Function NewSpread(rowCount As Integer, columnCount As Integer) As FpSpread
-        Dim spread As New FpSpread With {.Size = New Size(400, 300)}
+    Function NewSpread(rowCount As Integer, columnCount As Integer) As KeySpread
+        Dim spread As New KeySpread With {.Size = New Size(400, 300)}
         spread.Sheets.Add(New SheetView With {.RowCount = rowCount, .ColumnCount = columnCount})
         Dim form As New Form With {.Size = New Size(450, 350)}
         form.Controls.Add(spread)
         form.Show()
         Return spread
     End Function
+
+    ''' <summary>A grid that takes a key press through its own key handling, as the focused grid does.</summary>
+    Class KeySpread
+        Inherits FpSpread
+
+        Sub Press(keyData As Keys)
+            OnKeyDown(New KeyEventArgs(keyData))
+        End Sub
+    End Class
 
     ''' <summary>
     ''' Runs action, which opens a modal window; once that window is open, answer is called with
