@@ -289,7 +289,7 @@ Namespace FarPoint.Win.Spread
         ''' <summary>The last row with a value in any cell, or -1.</summary>
         Public Function GetLastNonEmptyRow(flag As NonEmptyItemFlag) As Integer
             For r = _rows.Count - 1 To 0 Step -1
-                If _rows(r).Data.Values.Any(Function(d) d.ContainsKey("Value") AndAlso d("Value") IsNot Nothing) Then Return r
+                If _rows(r).Data.Keys.Any(Function(c) _rows(r).Cell(c, "Value") IsNot Nothing) Then Return r
             Next
             Return -1
         End Function
