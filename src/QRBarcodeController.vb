@@ -28,11 +28,10 @@ Public Class QRBarcodeController
 
   Private Sub SetFormLocation()
     Dim fpSpread As FarPoint.Win.Spread.FpSpread = DirectCast(_cell.Parent?.Parent, FarPoint.Win.Spread.SheetView).FpSpread
-    Dim frmThis As System.Windows.Forms.Form = fpSpread.FindForm
     ' The rectangle is relative to the spread control, measured in its first row and column
     ' viewport.
     Dim current As System.Drawing.Rectangle = fpSpread.GetCellRectangle(0, 0, _cell.Row.Index, _cell.Column.Index)
-    Dim pointThis As System.Drawing.Point = frmThis.PointToScreen(fpSpread.Location)
+    Dim pointThis As System.Drawing.Point = fpSpread.Parent.PointToScreen(fpSpread.Location)
     ' Adding the cell height places the dialog just below the cell, in screen coordinates.
     _view.Location = New System.Drawing.Point(current.X + pointThis.X, current.Y + pointThis.Y + current.Height)
   End Sub

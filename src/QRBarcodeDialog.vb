@@ -5,5 +5,6 @@ Public Class QRBarcodeDialog
     ' is open.
     Dim controller As New QRBarcodeController(f, cell)
     f.ShowDialog()
+    f.Dispose()
   End Sub
 End Class

@@ -119,8 +119,14 @@ Public Class SpreadGraphController
         Select Case kind
             Case KindOfSeries.ClusteredBarSeries
                 Dim serieses As New ClusteredBarSeries()
+                ' A series created under another kind keeps it and goes into the plot area beside
+                ' the cluster.
                 For Each series As YSeries In ySeriesDic.Values
-                    serieses.Series.Add(CType(series, BarSeries))
+                    If TypeOf series Is BarSeries Then
+                        serieses.Series.Add(CType(series, BarSeries))
+                    Else
+                        ypa.Series.Add(series)
+                    End If
                 Next
 
                 ypa.Series.Add(serieses)
@@ -163,7 +169,7 @@ Public Class SpreadGraphController
         chart.Rectangle = New Rectangle(New Point(0, 0), sv.FpSpread.Size)
 
 
-        chart.SheetName = "Sheet1"
+        chart.SheetName = sv.SheetName
         sv.Charts.Add(chart)
 
     End Sub

@@ -309,8 +309,11 @@ Public Module modComSpread
                         If isXlsx Then
                             saveFlag = saveFlag Or 16
                         End If
-                        FpSpread.SaveExcel(strFile, saveFlag)
-                        FpSpread.Sheets(i).Protect = True
+                        Try
+                            FpSpread.SaveExcel(strFile, saveFlag)
+                        Finally
+                            FpSpread.Sheets(i).Protect = True
+                        End Try
                     End If
                     If MsgYn = True Then MessageBoxEx.Show("저장되었습니다.", "다 온 시 스 템 (주)", MessageBoxButtons.OK)
                 End If
@@ -367,21 +370,10 @@ Public Module modComSpread
         myTimer.Stop()
 
         ' This works on whatever cell is active when the tick fires, not on the cell captured at
-        ' dropdown time, and it checks the column type before the cell type, the reverse of the
-        ' dropdown handler.
+        ' dropdown time; like the dropdown handler it checks the cell type before the column type.
         With SprTimerObj.ActiveSheet
             ' 활성화 되어 있는 Cell에 콤보박스셀타입에 Editable을 취소한다.
-            If .Columns(.ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Columns(.ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
-                MyCombo = .Columns(.ActiveColumnIndex).CellType
-
-                SprTimerObj.SuspendLayout()
-
-                MyCombo.Editable = True
-
-                SprTimerObj.ResumeLayout(True)
-
-                .Columns(.ActiveColumnIndex).CellType = MyCombo
-            ElseIf .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
+            If .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
                 MyCombo = .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType
 
                 SprTimerObj.SuspendLayout()
@@ -391,6 +383,16 @@ Public Module modComSpread
                 SprTimerObj.ResumeLayout(True)
 
                 .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType = MyCombo
+            ElseIf .Columns(.ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Columns(.ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
+                MyCombo = .Columns(.ActiveColumnIndex).CellType
+
+                SprTimerObj.SuspendLayout()
+
+                MyCombo.Editable = True
+
+                SprTimerObj.ResumeLayout(True)
+
+                .Columns(.ActiveColumnIndex).CellType = MyCombo
             End If
         End With
 
@@ -706,8 +708,8 @@ Public Module modComSpread
 
         If PicSize = Nothing Then PicSize = New Size(16, 16)
         '이미지 설정
-        TNImg = New Bitmap(TruePicture, PicSize)
-        FNImg = New Bitmap(FalsePicture, PicSize)
+        If TruePicture IsNot Nothing Then TNImg = New Bitmap(TruePicture, PicSize)
+        If FalsePicture IsNot Nothing Then FNImg = New Bitmap(FalsePicture, PicSize)
 
         With Sv
             CbCt.Picture(CheckBoxPictureIndex.[True]) = TNImg
@@ -890,8 +892,8 @@ Public Module modComSpread
 
         If PicSize = Nothing Then PicSize = New Size(16, 16)
         '이미지 설정
-        TNImg = New Bitmap(TruePicture, PicSize)
-        FNImg = New Bitmap(FalsePicture, PicSize)
+        If TruePicture IsNot Nothing Then TNImg = New Bitmap(TruePicture, PicSize)
+        If FalsePicture IsNot Nothing Then FNImg = New Bitmap(FalsePicture, PicSize)
 
         With Sv
             CbCt.Picture(CheckBoxPictureIndex.[True]) = TNImg
@@ -1013,13 +1015,16 @@ Public Module modComSpread
                                     End If
                                 Else
                                     Dim Nrec_1 As SpreadNodeRecord = CType(Ssheet.Cells(nRowNum, rtCol).Tag, SpreadNodeRecord)
-                                    If Nrec_1.Visible = False Then
-                                        FindCellCol = 0
+                                    ' FindCellCol is the column of a collapsed sub-node; rows
+                                    ' deeper than it stay hidden until a row at its level or left.
+                                    If rtCol <= FindCellCol Then FindCellCol = -1
+                                    If Nrec_1.Visible = False AndAlso FindCellCol = -1 Then
+                                        FindCellCol = rtCol
                                     End If
                                     If Ssheet.Rows(nRowNum).Visible <> Nrec_1.Visible Then
                                         Ssheet.Rows(nRowNum).Visible = Nrec_1.Visible
                                     End If
-                                    If FindCellCol = 0 Then
+                                    If FindCellCol <> -1 Then
                                         If Nrec_1.Visible = True Then
                                             Ssheet.Rows(nRowNum).Visible = False
                                         End If

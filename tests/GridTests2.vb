@@ -125,7 +125,7 @@ Public Class GridTests2
         Node_Create(sv, 0, 0, "A", "A", Bmp, Bmp)
         SubNode_Add(sv, 1, 0, "A", "a1")
         SubNode_Add(sv, 2, 0, "A", "a2")
-        Node_Create(sv, 3, 0, "B", "B", Bmp, Bmp)
+        Node_Create(sv, 3, 0, "B", "B")
         SubNode_Add(sv, 4, 0, "B", "b1")
         Assert.IsType(Of CheckBoxCellType)(sv.Cells(0, 0).CellType)
         Assert.Equal("10010", Vis(sv))
@@ -172,6 +172,16 @@ Public Class GridTests2
         sNode_HideMode(s, 1, 3, 0)
         Assert.Equal("1111100", Vis(s.Sheets(1)))
         Assert.Equal("1110100", Vis(sv))
+        ' Expanding A keeps the collapsed A1 shut and shows its expanded sibling A3's rows.
+        Dim t = NewSpread(5, 2), tv = t.ActiveSheet
+        sNode_Create(tv, 0, 0, "A")
+        For Each r In {1, 3}
+            sNode_SubCreate(tv, r, 0, "A") : sNode_Create(tv, r, 1, "A" & r) : sNode_SubCreate(tv, r + 1, 1, "A" & r)
+        Next
+        Click(t, 1, 1, True, AddressOf sNode_ButtonClickedEvent)
+        Click(t, 0, 0, True, AddressOf sNode_ButtonClickedEvent)
+        Click(t, 0, 0, False, AddressOf sNode_ButtonClickedEvent)
+        Assert.Equal("11011", Vis(tv))
     End Sub
 
     Private Shared Function CheckSheet() As FpSpread
