@@ -44,7 +44,7 @@ Partial Class frmQRBarcode
         Me.LabelControl4 = New DevExpress.XtraEditors.LabelControl()
         Me.sePaddingLeft = New DevExpress.XtraEditors.SpinEdit()
         Me.LabelControl5 = New DevExpress.XtraEditors.LabelControl()
-        Me.sePaddingRight = New DevExpress.XtraEditors.SpinEdit()
+        Me.sePaddingTop = New DevExpress.XtraEditors.SpinEdit()
         CType(Me.PanelControl1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.PanelControl1.SuspendLayout()
         Me.FlowLayoutPanel1.SuspendLayout()
@@ -62,7 +62,7 @@ Partial Class frmQRBarcode
         CType(Me.StackPanel3, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.StackPanel3.SuspendLayout()
         CType(Me.sePaddingLeft.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.sePaddingRight.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.sePaddingTop.Properties, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'PanelControl1
@@ -249,7 +249,7 @@ Partial Class frmQRBarcode
         Me.StackPanel3.Controls.Add(Me.LabelControl4)
         Me.StackPanel3.Controls.Add(Me.sePaddingLeft)
         Me.StackPanel3.Controls.Add(Me.LabelControl5)
-        Me.StackPanel3.Controls.Add(Me.sePaddingRight)
+        Me.StackPanel3.Controls.Add(Me.sePaddingTop)
         Me.StackPanel3.Location = New System.Drawing.Point(3, 168)
         Me.StackPanel3.Name = "StackPanel3"
         Me.StackPanel3.Size = New System.Drawing.Size(320, 33)
@@ -311,17 +311,17 @@ Partial Class frmQRBarcode
         Me.LabelControl5.TabIndex = 3
         Me.LabelControl5.Text = "Top"
         '
-        'sePaddingRight
+        'sePaddingTop
         '
-        Me.sePaddingRight.EditValue = New Decimal(New Integer() {0, 0, 0, 0})
-        Me.sePaddingRight.Location = New System.Drawing.Point(233, 2)
-        Me.sePaddingRight.Name = "sePaddingRight"
-        Me.sePaddingRight.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
-        Me.sePaddingRight.Properties.IsFloatValue = False
-        Me.sePaddingRight.Properties.MaskSettings.Set("mask", "N00")
-        Me.sePaddingRight.Properties.MaxValue = New Decimal(New Integer() {999, 0, 0, 0})
-        Me.sePaddingRight.Size = New System.Drawing.Size(66, 28)
-        Me.sePaddingRight.TabIndex = 4
+        Me.sePaddingTop.EditValue = New Decimal(New Integer() {0, 0, 0, 0})
+        Me.sePaddingTop.Location = New System.Drawing.Point(233, 2)
+        Me.sePaddingTop.Name = "sePaddingTop"
+        Me.sePaddingTop.Properties.Buttons.AddRange(New DevExpress.XtraEditors.Controls.EditorButton() {New DevExpress.XtraEditors.Controls.EditorButton(DevExpress.XtraEditors.Controls.ButtonPredefines.Combo)})
+        Me.sePaddingTop.Properties.IsFloatValue = False
+        Me.sePaddingTop.Properties.MaskSettings.Set("mask", "N00")
+        Me.sePaddingTop.Properties.MaxValue = New Decimal(New Integer() {999, 0, 0, 0})
+        Me.sePaddingTop.Size = New System.Drawing.Size(66, 28)
+        Me.sePaddingTop.TabIndex = 4
         '
         'frmQRBarcode
         '
@@ -356,7 +356,7 @@ Partial Class frmQRBarcode
         CType(Me.StackPanel3, System.ComponentModel.ISupportInitialize).EndInit()
         Me.StackPanel3.ResumeLayout(False)
         CType(Me.sePaddingLeft.Properties, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.sePaddingRight.Properties, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.sePaddingTop.Properties, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
 
     End Sub
@@ -374,7 +374,7 @@ Partial Class frmQRBarcode
     Friend WithEvents sePaddingLeft As DevExpress.XtraEditors.SpinEdit
     Friend WithEvents LabelControl4 As DevExpress.XtraEditors.LabelControl
     Friend WithEvents LabelControl5 As DevExpress.XtraEditors.LabelControl
-    Friend WithEvents sePaddingRight As DevExpress.XtraEditors.SpinEdit
+    Friend WithEvents sePaddingTop As DevExpress.XtraEditors.SpinEdit
     Friend WithEvents StackPanel4 As DevExpress.Utils.Layout.StackPanel
     Friend WithEvents LabelControl6 As DevExpress.XtraEditors.LabelControl
     Friend WithEvents chkQRBarcode As DevExpress.XtraEditors.CheckEdit

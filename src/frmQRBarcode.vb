@@ -32,7 +32,7 @@ Public Class frmQRBarcode
         _cont.PaddingChanged()
     End Sub
 
-    Private Sub sePaddingRight_EditValueChanged(sender As Object, e As EventArgs) Handles sePaddingRight.EditValueChanged
+    Private Sub sePaddingTop_EditValueChanged(sender As Object, e As EventArgs) Handles sePaddingTop.EditValueChanged
         If _isLoaded = False Then Return
 
         _cont.PaddingChanged()
@@ -112,15 +112,14 @@ Public Class frmQRBarcode
 
     Public Property PaddingTop() As Integer Implements IQRBarcode.PaddingTop
         Get
-            ' Top padding is held in sePaddingRight, the spinner beside the Top label.
-            If sePaddingRight.Value < 0 Then
+            If sePaddingTop.Value < 0 Then
                 Return 0
             Else
-                Return sePaddingRight.Value
+                Return sePaddingTop.Value
             End If
         End Get
         Set(ByVal value As Integer)
-            sePaddingRight.Value = If(value < 0, 0, value)
+            sePaddingTop.Value = If(value < 0, 0, value)
         End Set
     End Property
 

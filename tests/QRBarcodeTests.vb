@@ -31,7 +31,7 @@ Public Class QRBarcodeTests
     Private Shared Function State(f As Form) As String
         Return String.Join("|", Ctl(Of CheckBox)(f, "chkQRBarcode").Checked, Ctl(Of TextBox)(f, "txtText").Text,
                            Ctl(Of NumericUpDown)(f, "seSize").Value, Ctl(Of NumericUpDown)(f, "sePaddingLeft").Value,
-                           Ctl(Of NumericUpDown)(f, "sePaddingRight").Value)
+                           Ctl(Of NumericUpDown)(f, "sePaddingTop").Value)
     End Function
 
     Private Shared Sub Drag(c As Control, dx As Integer, dy As Integer)
@@ -64,7 +64,7 @@ Public Class QRBarcodeTests
                            Ctl(Of Button)(f, "btnBscodeKey").PerformClick()
                            Ctl(Of NumericUpDown)(f, "seSize").Value = 25
                            Ctl(Of NumericUpDown)(f, "sePaddingLeft").Value = 5
-                           Ctl(Of NumericUpDown)(f, "sePaddingRight").Value = 6
+                           Ctl(Of NumericUpDown)(f, "sePaddingTop").Value = 6
                            Drag(Ctl(Of Label)(f, "LabelControl1"), 10, 20)
                            dragged = f.Location
                            Ctl(Of Button)(f, "btnExit").PerformClick()
@@ -119,7 +119,7 @@ Public Class QRBarcodeTests
                            Ctl(Of Button)(f, "btnBscodeKey").PerformClick()
                            text = Ctl(Of TextBox)(f, "txtText").Text
                            Ctl(Of NumericUpDown)(f, "sePaddingLeft").Value = -5
-                           Ctl(Of NumericUpDown)(f, "sePaddingRight").Value = -1
+                           Ctl(Of NumericUpDown)(f, "sePaddingTop").Value = -1
                            Ctl(Of Button)(f, "btnExit").PerformClick()
                        End Sub)
 
