@@ -64,7 +64,7 @@ Public Class SpreadGraphController
     ''' ClusteredBarSeries builds a plain BarSeries because YPlotAreaAdd casts each series to
     ''' BarSeries before nesting it. An existing series is extended instead of replaced.
     ''' </summary>
-    Private Function GetSeries(categoryName As String, value As Double, Optional ySeries As Object = Nothing) As YSeries
+    Private Function GetSeries(categoryName As String, value As Double, Optional ySeries As YSeries = Nothing) As YSeries
         If ySeries Is Nothing Then
             Select Case kind
                 Case KindOfSeries.BarSeries
@@ -83,7 +83,7 @@ Public Class SpreadGraphController
         ySeries.CategoryNames.Add(categoryName)
         ySeries.Values.Add(value)
 
-        Return CType(ySeries, YSeries)
+        Return ySeries
     End Function
 
     ''' <summary>

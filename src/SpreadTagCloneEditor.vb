@@ -133,10 +133,10 @@ Public Class SpreadTagCloneEditor
                 ' この名前のプロパティまたはフィールドの値を破棄します: 'cloneSpread'
                 If cloneSpread IsNot Nothing Then
                     ' The cloned sheets belong to this spread.
-                    CType(cloneSpread, IDisposable).Dispose()
+                    cloneSpread.Dispose()
                 End If
                 ' この名前のプロパティまたはフィールドの値を破棄します: 'editBase'
-                CType(editBase, IDisposable).Dispose()
+                editBase.Dispose()
             End If
 
             pageSvDict = Nothing

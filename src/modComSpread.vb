@@ -373,7 +373,7 @@ Public Module modComSpread
         ' dropdown time; like the dropdown handler it checks the cell type before the column type.
         With SprTimerObj.ActiveSheet
             ' 활성화 되어 있는 Cell에 콤보박스셀타입에 Editable을 취소한다.
-            If .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
+            If .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType IsNot Nothing AndAlso .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType.ToString = "ComboBoxCellType" Then
                 MyCombo = .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType
 
                 SprTimerObj.SuspendLayout()
@@ -383,7 +383,7 @@ Public Module modComSpread
                 SprTimerObj.ResumeLayout(True)
 
                 .Cells(.ActiveRowIndex, .ActiveColumnIndex).CellType = MyCombo
-            ElseIf .Columns(.ActiveColumnIndex).CellType IsNot Nothing AndAlso DirectCast(.Columns(.ActiveColumnIndex).CellType, Object).ToString = "ComboBoxCellType" Then
+            ElseIf .Columns(.ActiveColumnIndex).CellType IsNot Nothing AndAlso .Columns(.ActiveColumnIndex).CellType.ToString = "ComboBoxCellType" Then
                 MyCombo = .Columns(.ActiveColumnIndex).CellType
 
                 SprTimerObj.SuspendLayout()
