@@ -91,9 +91,7 @@ Public Class SpreadGraphController
     ''' </summary>
     Public Sub YSeriesAdd(categoryName As String, value As Object, seriesName As String)
         If ySeriesDic.ContainsKey(seriesName) = True Then
-            Dim ySeries As YSeries = ySeriesDic(seriesName)
-            Dim retYSeries As YSeries = GetSeries(categoryName, CDbl(value), ySeries)
-            ySeriesDic(seriesName) = retYSeries
+            ySeriesDic(seriesName) = GetSeries(categoryName, CDbl(value), ySeriesDic(seriesName))
         Else
             Dim newYSeries As YSeries = GetSeries(categoryName, CDbl(value), Nothing)
             newYSeries.SeriesName = seriesName

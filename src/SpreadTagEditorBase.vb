@@ -36,8 +36,7 @@ Public Class SpreadTagEditorBase
             listLoop.Add(list(0))
             list.RemoveAt(0)
             If listLoop.Count = lineCount OrElse list.Count = 0 Then
-                Dim joinText As Object = Join(listLoop.ToArray(), vbCrLf)
-                PageDictAdd(page, cellTag, joinText)
+                PageDictAdd(page, cellTag, Join(listLoop.ToArray(), vbCrLf))
                 listLoop.Clear()
                 page += 1
             End If
