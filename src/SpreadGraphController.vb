@@ -41,19 +41,19 @@ Public Class SpreadGraphController
     ''' Passing True hides the headers and scroll bars and scrolls to the top-left cell. Passing
     ''' False restores them and removes every chart.
     ''' </summary>
-    Public Sub SetSheetHeaderVisible(bool As Boolean)
+    Public Sub SetSheetHeaderVisible(hide As Boolean)
 
         Dim fpSheet As FpSpread = sv.FpSpread
-        sv.ColumnHeader.Visible = Not bool
-        sv.RowHeader.Visible = Not bool
-        If bool = True Then
+        sv.ColumnHeader.Visible = Not hide
+        sv.RowHeader.Visible = Not hide
+        If hide = True Then
             sv.SetActiveCell(0, 0)
             fpSheet.SetViewportTopRow(0, 0)
             fpSheet.HorizontalScrollBarPolicy = ScrollBarPolicy.Never
             fpSheet.VerticalScrollBarPolicy = ScrollBarPolicy.Never
         End If
 
-        If bool = False Then
+        If hide = False Then
             fpSheet.HorizontalScrollBarPolicy = ScrollBarPolicy.AsNeeded
             fpSheet.VerticalScrollBarPolicy = ScrollBarPolicy.AsNeeded
             sv.Charts.Clear()

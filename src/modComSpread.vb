@@ -18,7 +18,7 @@ Public Module modComSpread
     Public Sub ComboDropDownWidth_Spread(ByVal Spread As FpSpread, ByVal e As EditorNotifyEventArgs)
         'Spread 들어박혀 있는 콤보박스의 넓이를, 그 열의 넓이와 콤보박스의 안에 들어박혀 있는 글의 길이에 맞추어서 크면은 콤보박스 넓이에 맞춘다.
 
-        Dim ThisNodeList As Integer = 0
+        Dim TextWidth As Integer = 0
         Dim SizeW As Integer = 0
         '콤보박스
         Dim cbct As CellType.ComboBoxCellType = Nothing
@@ -38,8 +38,8 @@ Public Module modComSpread
         ' ListWidth only grows. A column of 80 px with a widest item measuring 120 px in the
         ' spread's font gets a 120 px list.
         For Each str As String In strCombo
-            ThisNodeList = TextRenderer.MeasureText(str.ToString, Spread.Font).Width
-            If ThisNodeList > SizeW Then SizeW = ThisNodeList
+            TextWidth = TextRenderer.MeasureText(str.ToString, Spread.Font).Width
+            If TextWidth > SizeW Then SizeW = TextWidth
         Next
         cbct.ListWidth = SizeW
     End Sub
@@ -192,12 +192,12 @@ Public Module modComSpread
         Dim screenPoint As Point = enter_spr.PointToScreen(Point.Empty)
         Dim pointX As Integer = screenPoint.X
         Dim pointY As Integer = screenPoint.Y
-        Dim pointW As Integer = (screenPoint.X + enter_spr.Width) - enter_spr.VerticalScrollBar.Size.Width - 10
-        Dim pointH As Integer = (screenPoint.Y + enter_spr.Height) - enter_spr.HorizontalScrollBar.Size.Height - 10
+        Dim pointRight As Integer = (screenPoint.X + enter_spr.Width) - enter_spr.VerticalScrollBar.Size.Width - 10
+        Dim pointBottom As Integer = (screenPoint.Y + enter_spr.Height) - enter_spr.HorizontalScrollBar.Size.Height - 10
         Dim cPoint As Point = New Point(Cursor.Position)
         ' The right and bottom limits leave out the scroll bars and a 10 px margin. The cursor on
         ' or outside those limits ends edit mode.
-        If cPoint.X <= pointX Or cPoint.X >= pointW Or cPoint.Y <= pointY Or cPoint.Y >= pointH Then
+        If cPoint.X <= pointX Or cPoint.X >= pointRight Or cPoint.Y <= pointY Or cPoint.Y >= pointBottom Then
             enter_spr.EditMode = False
         End If
     End Sub
@@ -444,7 +444,7 @@ Public Module modComSpread
 
         ' Produces a left-aligned line break in the given font size. It is used as vertical
         ' spacing of 30 after the title and 15 after the date/page line.
-        Dim myskin As Func(Of Integer, String) = Function(ByVal numb As Integer) "/l/fz""" & numb & """ /n"
+        Dim LineSpacing As Func(Of Integer, String) = Function(ByVal fontSize As Integer) "/l/fz""" & fontSize & """ /n"
 
 
         If FpSpread.ActiveSheet.GetLastNonEmptyRow(NonEmptyItemFlag.Data) < 0 Then
@@ -472,7 +472,7 @@ Public Module modComSpread
             Try
                 MyHead = "/c/fn""돋움""/fz""18""/fb1/fs1/f1" & TitleMyung
                 MyFoot = Space(2) & "/l/fn""돋움""/fz""10""/fb1/fu0/fs2/f2 출력일자: " & PrtYmd & "/c/fn""돋움""/fz""10""/fb1/fu0/fs2/f2" & HeaderMyung & "/r/fn""돋움""/fz""10""/fb1/fu0/fs2/f2 페이지: /p///pc"
-                PInfo.Header = MyHead & myskin(30) & MyFoot & myskin(15)
+                PInfo.Header = MyHead & LineSpacing(30) & MyFoot & LineSpacing(15)
 
                 If FooterMyung <> "" Then PInfo.Footer = "/r/fn""돋움""/fz""12""/fb1/fu0/fs2/f2" & FooterMyung
 
@@ -647,10 +647,10 @@ Public Module modComSpread
         '2019 . 01 . 발표에 만들어봄
 
         e.Cancel = True
-        Dim Row As Integer
+        Dim RowCnt As Integer
         With Sv
 
-            Row = e.RowEnd - e.RowBegin + 1
+            RowCnt = e.RowEnd - e.RowBegin + 1
 
             If e.RowBegin = e.DestinationRowBegin Then Exit Sub
 
@@ -659,13 +659,13 @@ Public Module modComSpread
             If e.RowBegin < 0 Or e.DestinationRowBegin < 0 Or e.RowBegin > .RowCount - 1 Or e.DestinationRowBegin > .RowCount - 1 Then Exit Sub
 
             If e.RowBegin > e.DestinationRowBegin Then
-                .AddRows(e.DestinationRowBegin, Row)
-                .CopyRange(e.RowBegin + Row, 0, e.DestinationRowBegin, 0, Row, .ColumnCount, False)
-                .RemoveRows(e.RowBegin + Row, Row)
+                .AddRows(e.DestinationRowBegin, RowCnt)
+                .CopyRange(e.RowBegin + RowCnt, 0, e.DestinationRowBegin, 0, RowCnt, .ColumnCount, False)
+                .RemoveRows(e.RowBegin + RowCnt, RowCnt)
             Else
-                .AddRows(e.DestinationRowBegin + Row, Row)
-                .CopyRange(e.RowBegin, 0, e.DestinationRowBegin + Row, 0, Row, .ColumnCount, False)
-                .RemoveRows(e.RowBegin, Row)
+                .AddRows(e.DestinationRowBegin + RowCnt, RowCnt)
+                .CopyRange(e.RowBegin, 0, e.DestinationRowBegin + RowCnt, 0, RowCnt, .ColumnCount, False)
+                .RemoveRows(e.RowBegin, RowCnt)
             End If
         End With
     End Sub
@@ -678,21 +678,21 @@ Public Module modComSpread
     Public Sub SpreadRow_UPandDown(ByVal Sv As SheetView, ByVal UP As Boolean)
         With Sv
             If .RowCount = 0 Then Exit Sub
-            Dim B As Integer = .ActiveRowIndex
+            Dim ActiveRow As Integer = .ActiveRowIndex
 
             If UP Then
-                If B = 0 Then Exit Sub
-                Dim Nums As Integer = B - 1
+                If ActiveRow = 0 Then Exit Sub
+                Dim Nums As Integer = ActiveRow - 1
                 .AddRows(Nums, 1)
-                .CopyRange(B + 1, 0, Nums, 0, 1, .ColumnCount, False)
-                .RemoveRows(B + 1, 1)
+                .CopyRange(ActiveRow + 1, 0, Nums, 0, 1, .ColumnCount, False)
+                .RemoveRows(ActiveRow + 1, 1)
                 .SetActiveCell(Nums, .ActiveColumnIndex)
             Else
-                If B = .RowCount - 1 Then Exit Sub
-                Dim Nums As Integer = B
+                If ActiveRow = .RowCount - 1 Then Exit Sub
+                Dim Nums As Integer = ActiveRow
                 .AddRows(Nums, 1)
-                .CopyRange(B + 2, 0, Nums, 0, 1, .ColumnCount, False)
-                .RemoveRows(B + 2, 1)
+                .CopyRange(ActiveRow + 2, 0, Nums, 0, 1, .ColumnCount, False)
+                .RemoveRows(ActiveRow + 2, 1)
                 .SetActiveCell(Nums + 1, .ActiveColumnIndex)
             End If
         End With
@@ -855,17 +855,17 @@ Public Module modComSpread
         ' 헤더의 열 Index Dictionary 얻기 구분 0 = Columns.Tag, 1 = Rows.Tag
         Dim Ret As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer)
         With Spread.Sheets(nSheet)
-            Dim Arr As String
+            Dim TagText As String
             Select Case Gubun
                 Case 0
                     For I As Integer = 0 To .ColumnCount - 1
-                        Arr = Trim(.Columns(I).Tag)
-                        If Ret.Keys.Contains(Arr) = False Then Ret.Add(Arr, I)
+                        TagText = Trim(.Columns(I).Tag)
+                        If Ret.Keys.Contains(TagText) = False Then Ret.Add(TagText, I)
                     Next
                 Case 1
                     For I As Integer = 0 To .RowCount - 1
-                        Arr = Trim(.Rows(I).Tag)
-                        If Ret.Keys.Contains(Arr) = False Then Ret.Add(Arr, I)
+                        TagText = Trim(.Rows(I).Tag)
+                        If Ret.Keys.Contains(TagText) = False Then Ret.Add(TagText, I)
                     Next
             End Select
         End With
@@ -1185,11 +1185,11 @@ Public Module modComSpread
     Public Sub SetEmptyTextToLastCell(ByVal sv As SheetView)
         ' Gives the bottom-right cell a single space when it is empty; an empty sheet is left
         ' untouched.
-        Dim lastCellDummy1 As Integer = sv.RowCount - 1
-        Dim lastCellDummy2 As Integer = sv.ColumnCount - 1
-        If lastCellDummy1 <> -1 AndAlso lastCellDummy2 <> -1 Then
-            If sv.Cells(lastCellDummy1, lastCellDummy2).Value Is Nothing Then
-                sv.Cells(lastCellDummy1, lastCellDummy2).Value = " "
+        Dim lastRow As Integer = sv.RowCount - 1
+        Dim lastColumn As Integer = sv.ColumnCount - 1
+        If lastRow <> -1 AndAlso lastColumn <> -1 Then
+            If sv.Cells(lastRow, lastColumn).Value Is Nothing Then
+                sv.Cells(lastRow, lastColumn).Value = " "
             End If
         End If
     End Sub
