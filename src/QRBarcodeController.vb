@@ -31,9 +31,9 @@ Public Class QRBarcodeController
     ' The rectangle is relative to the spread control, measured in its first row and column
     ' viewport.
     Dim current As System.Drawing.Rectangle = fpSpread.GetCellRectangle(0, 0, _cell.Row.Index, _cell.Column.Index)
-    Dim pointThis As System.Drawing.Point = fpSpread.Parent.PointToScreen(fpSpread.Location)
+    Dim spreadLocation As System.Drawing.Point = fpSpread.Parent.PointToScreen(fpSpread.Location)
     ' Adding the cell height places the dialog just below the cell, in screen coordinates.
-    _view.Location = New System.Drawing.Point(current.X + pointThis.X, current.Y + pointThis.Y + current.Height)
+    _view.Location = New System.Drawing.Point(current.X + spreadLocation.X, current.Y + spreadLocation.Y + current.Height)
   End Sub
 
   Public Sub New(view As IQRBarcode, cell As Cell)
