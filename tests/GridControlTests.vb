@@ -4,7 +4,7 @@ Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 Imports NPOI.SS.UserModel.WorkbookFactory
 
-Public Class GridTests1
+Public Class GridControlTests
     Private Class DropSpread
         Inherits FpSpread
         Sub Drop()

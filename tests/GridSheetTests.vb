@@ -1,7 +1,7 @@
 Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 
-Public Class GridTests2
+Public Class GridSheetTests
     Private Shared ReadOnly Bmp As New Bitmap(8, 8)
 
     ''' <summary>A spread whose cell (r, c) holds r * 10 + c.</summary>
